@@ -261,6 +261,23 @@ Partial Public Class threatscan
         persent.Text = "RSpotbot is scanning threats...."
     End Sub
 
+    Private Sub SPYWAREDBramdisk()
+        Dim dbrow As Int16 = 0
+        For Each dbline As String In File.ReadAllLines(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "spywaredb.txt"))
+            If dbline.Trim() <> "" Then
+                Dim dbfield() As String = dbline.Split("|"c)
+                SPYWAREDB(dbrow, 0) = dbfield(0)
+                SPYWAREDB(dbrow, 1) = dbfield(1)
+                SPYWAREDB(dbrow, 2) = dbfield(2)
+                dbrow = dbrow + 1
+            End If
+        Next
+    End Sub
+
+    Private Sub ShowInfo(ByVal info As String)
+        moreinfo.AppendText(info & vbCrLf)
+    End Sub
+
     Private Sub endscan_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles endscan.Click
         Dim stopquery As Int16
 
