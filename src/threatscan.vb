@@ -278,6 +278,35 @@ Partial Public Class threatscan
         moreinfo.AppendText(info & vbCrLf)
     End Sub
 
+    Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
+        ' Rows that the database left empty are passed over within this tick.
+        Do While dbodbc <= 5287 AndAlso SPYWAREDB(dbodbc, 0) = ""
+            dbodbc = dbodbc + 1
+        Loop
+        If dbodbc > 5287 Then
+            Timer1.Enabled = False
+            ProgressBar1.Value = ProgressBar1.Maximum
+            persent.Text = "Threats scan is complete. 100%"
+            ShowInfo("Threats scan is complete: " & detectspy & " threat(s) found.")
+            If detectspy > 0 Then killspyware.Enabled = True
+            Exit Sub
+        End If
+        Dim spyfile As String = Environment.ExpandEnvironmentVariables(SPYWAREDB(dbodbc, 2))
+        nowscan.Text = SPYWAREDB(dbodbc, 0)
+        scanmore.Text = spyfile
+        If File.Exists(spyfile) Then
+            detectSPYWAREDB(detectspy, 0) = SPYWAREDB(dbodbc, 0)
+            detectSPYWAREDB(detectspy, 1) = spyfile
+            detectspy = detectspy + 1
+            infected.Text = detectspy
+            ShowInfo("Detected: " & SPYWAREDB(dbodbc, 0) & " (" & SPYWAREDB(dbodbc, 1) & ") " & spyfile)
+        End If
+        dbodbc = dbodbc + 1
+        inspected.Text = inspected.Text + 1
+        ProgressBar1.Value = Math.Min(dbodbc, ProgressBar1.Maximum)
+        persent.Text = "RSpotbot is scanning threats.... " & Int(dbodbc * 100 / 5288) & "%"
+    End Sub
+
     Private Sub endscan_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles endscan.Click
         Dim stopquery As Int16
 

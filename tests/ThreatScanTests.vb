@@ -20,6 +20,40 @@ Public Class ThreatScanTests
         ticker.Start()
     End Sub
 
+    ' Starts a scan from console's button, as a user does.
+    Private Shared Function OpenScan() As threatscan
+        Global.RProtectS7.My.MyProject.Forms.console.Show()
+        Global.RProtectS7.My.MyProject.Forms.console.startscan.PerformClick()
+        Return Global.RProtectS7.My.MyProject.Forms.threatscan
+    End Function
+
+    ' Scans with %APPDATA% and %LOCALAPPDATA% in folder, until the scan window's timer stops.
+    Private Shared Function ScanIn(ByVal folder As String) As threatscan
+        Environment.SetEnvironmentVariable("APPDATA", folder)
+        Environment.SetEnvironmentVariable("LOCALAPPDATA", folder)
+        Dim scan = OpenScan()
+        Dim giveUp = Date.Now.AddSeconds(30)
+        While scan.Timer1.Enabled AndAlso Date.Now < giveUp
+            Application.DoEvents()
+        End While
+        Return scan
+    End Function
+
+    ' Creates in folder the files of the database's SpyAxe and WinFixer entries.
+    Private Shared Function Plant(ByVal folder As String) As String()
+        Dim files = {Path.Combine(folder, "SpyAxe", "SpyAxe.exe"), Path.Combine(folder, "WinFixer", "WinFixer.exe")}
+        For Each planted In files
+            Directory.CreateDirectory(Path.GetDirectoryName(planted))
+            File.WriteAllText(planted, "")
+        Next
+        Return files
+    End Function
+
+    Private Shared Sub CloseAll()
+        Global.RProtectS7.My.MyProject.Forms.threatscan.Close()
+        Global.RProtectS7.My.MyProject.Forms.console.Close()
+    End Sub
+
     <Fact>
     Public Sub StartShowsConsoleWhoseButtonOpensTheScan()
         Dim app = Global.RProtectS7.My.MyProject.Application
@@ -48,9 +82,7 @@ Public Class ThreatScanTests
     <Fact>
     Public Sub CancelAnsweredNoGoesOnAndYesShowsConsoleAgain()
         Dim main = Global.RProtectS7.My.MyProject.Forms.console
-        main.Show()
-        main.startscan.PerformClick()
-        Dim scan = Global.RProtectS7.My.MyProject.Forms.threatscan
+        Dim scan = OpenScan()
         Answer("No")
         scan.endscan.PerformClick()
         Assert.True(scan.Visible)
@@ -60,5 +92,21 @@ Public Class ThreatScanTests
         Assert.True(scan.IsDisposed)
         Assert.True(main.Visible)
         main.Close()
+    End Sub
+
+    <Fact>
+    Public Sub ScanReportsTheThreatFilesPresent()
+        Dim folder = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
+        Dim scan = ScanIn(folder)
+        Assert.Equal("0", scan.infected.Text)
+        Assert.False(scan.killspyware.Enabled)
+        CloseAll()
+        Plant(folder)
+        scan = ScanIn(folder)
+        Assert.Equal("2", scan.infected.Text)
+        Assert.Contains("SpyAxe", scan.moreinfo.Text)
+        Assert.Contains("WinFixer", scan.moreinfo.Text)
+        Assert.True(scan.killspyware.Enabled)
+        CloseAll()
     End Sub
 End Class
