@@ -307,6 +307,16 @@ Partial Public Class threatscan
         persent.Text = "RSpotbot is scanning threats.... " & Int(dbodbc * 100 / 5288) & "%"
     End Sub
 
+    Private Sub killspyware_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles killspyware.Click
+        Dim killspy As Int16
+
+        For killspy = 0 To detectspy - 1
+            File.Delete(detectSPYWAREDB(killspy, 1))
+            ShowInfo("Neutralized: " & detectSPYWAREDB(killspy, 0) & " " & detectSPYWAREDB(killspy, 1))
+        Next
+        killspyware.Enabled = False
+    End Sub
+
     Private Sub endscan_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles endscan.Click
         Dim stopquery As Int16
 

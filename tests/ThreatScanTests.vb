@@ -109,4 +109,16 @@ Public Class ThreatScanTests
         Assert.True(scan.killspyware.Enabled)
         CloseAll()
     End Sub
+
+    <Fact>
+    Public Sub NeutralizeRemovesTheThreatFilesOnly()
+        Dim folder = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
+        Dim planted = Plant(folder)
+        Dim bystander = Path.Combine(folder, "SpyAxe", "readme.txt")
+        File.WriteAllText(bystander, "")
+        ScanIn(folder).killspyware.PerformClick()
+        Assert.False(File.Exists(planted(0)) Or File.Exists(planted(1)))
+        Assert.True(File.Exists(bystander))
+        CloseAll()
+    End Sub
 End Class
