@@ -318,11 +318,7 @@ Partial Public Class threatscan
     End Sub
 
     Private Sub endscan_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles endscan.Click
-        Dim stopquery As Int16
-
-        stopquery = MsgBox("Do you want to cancel scan?", MsgBoxStyle.YesNo + MsgBoxStyle.Question, "RProtect S7")
-        ' 6 is the Yes result; any other answer leaves the scan running.
-        If stopquery = 6 Then
+        If MsgBox("Do you want to cancel scan?", MsgBoxStyle.YesNo + MsgBoxStyle.Question, "RProtect S7") = MsgBoxResult.Yes Then
             ' Stopped before the message box, because a modal box still pumps messages and the
             ' timer would keep scanning behind it.
             Timer1.Enabled = False
