@@ -8,7 +8,7 @@ Partial Public Class threatscan
     ''' </summary>
     Dim SPYWAREDB(5287, 2) As String
     Dim detectSPYWAREDB(5287, 1) As String
-    Dim dbodbc As Int16
+    Dim scanrow As Int16
     Dim detectspy As Int16
     Dim scandate(4) As Object
 
@@ -280,10 +280,10 @@ Partial Public Class threatscan
 
     Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
         ' Rows that the database left empty are passed over within this tick.
-        Do While dbodbc <= 5287 AndAlso SPYWAREDB(dbodbc, 0) = ""
-            dbodbc = dbodbc + 1
+        Do While scanrow <= 5287 AndAlso SPYWAREDB(scanrow, 0) = ""
+            scanrow = scanrow + 1
         Loop
-        If dbodbc > 5287 Then
+        If scanrow > 5287 Then
             Timer1.Enabled = False
             ProgressBar1.Value = ProgressBar1.Maximum
             persent.Text = "Threats scan is complete. 100%"
@@ -291,20 +291,20 @@ Partial Public Class threatscan
             If detectspy > 0 Then killspyware.Enabled = True
             Exit Sub
         End If
-        Dim spyfile As String = Environment.ExpandEnvironmentVariables(SPYWAREDB(dbodbc, 2))
-        nowscan.Text = SPYWAREDB(dbodbc, 0)
+        Dim spyfile As String = Environment.ExpandEnvironmentVariables(SPYWAREDB(scanrow, 2))
+        nowscan.Text = SPYWAREDB(scanrow, 0)
         scanmore.Text = spyfile
         If File.Exists(spyfile) Then
-            detectSPYWAREDB(detectspy, 0) = SPYWAREDB(dbodbc, 0)
+            detectSPYWAREDB(detectspy, 0) = SPYWAREDB(scanrow, 0)
             detectSPYWAREDB(detectspy, 1) = spyfile
             detectspy = detectspy + 1
             infected.Text = detectspy
-            ShowInfo("Detected: " & SPYWAREDB(dbodbc, 0) & " (" & SPYWAREDB(dbodbc, 1) & ") " & spyfile)
+            ShowInfo("Detected: " & SPYWAREDB(scanrow, 0) & " (" & SPYWAREDB(scanrow, 1) & ") " & spyfile)
         End If
-        dbodbc = dbodbc + 1
+        scanrow = scanrow + 1
         inspected.Text = inspected.Text + 1
-        ProgressBar1.Value = Math.Min(dbodbc, ProgressBar1.Maximum)
-        persent.Text = "RSpotbot is scanning threats.... " & Int(dbodbc * 100 / 5288) & "%"
+        ProgressBar1.Value = Math.Min(scanrow, ProgressBar1.Maximum)
+        persent.Text = "RSpotbot is scanning threats.... " & Int(scanrow * 100 / 5288) & "%"
     End Sub
 
     Private Sub killspyware_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles killspyware.Click
