@@ -256,12 +256,12 @@ Partial Public Class threatscan
         ProgressBar1.Maximum = 5287 'Stop detect scan database 5287ea
         ' The timer is already enabled, but its ticks run on this UI thread, so none can fire
         ' before Load returns and this list is loaded.
-        SPYWAREDBramdisk()
+        LoadSPYWAREDB()
         ShowInfo("Scanning threats....")
         persent.Text = "RSpotbot is scanning threats...."
     End Sub
 
-    Private Sub SPYWAREDBramdisk()
+    Private Sub LoadSPYWAREDB()
         Dim dbrow As Int16 = 0
         For Each dbline As String In File.ReadAllLines(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "spywaredb.txt"))
             If dbline.Trim() <> "" Then
